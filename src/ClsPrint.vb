@@ -293,7 +293,7 @@ Public Class ClsPrint
             ' The writer must be closed before sending, so every buffered line is on disk when
             ' SendFileToPrinter reads the file back.
             objWriter.Close()
-            SendFileToPrinter(StrPrinterName, Directory.GetCurrentDirectory & "\BarCode.Prn")
+            If SendFileToPrinter(StrPrinterName, Directory.GetCurrentDirectory & "\BarCode.Prn") = False Then MsgBox("Printing Failed!", MsgBoxStyle.Information, "Messages")
          ElseIf ChkResult = False Then
             Exit Sub
          End If
@@ -358,22 +358,23 @@ Public Class ClsPrint
                objWriter.WriteLine("<xpml></page></xpml><xpml><end/></xpml>")
 
                If Val(StrTotNoOfPrint) - Val(IntTotRecCount) = 2 Then
-
+                  objWriter.WriteLine("N")
                   objWriter.WriteLine("B812,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
+                  objWriter.WriteLine("A730,90,2,2,1,1,N,""" & StrBarcodeNo & """")
+                  objWriter.WriteLine("A806,157,2,2,1,1,N,""Maple Fabric Store""")
+                  objWriter.WriteLine("A801,27,2,2,1,1,N,""" & StrProduct & """")
+                  objWriter.WriteLine("A812,64,2,3,2,1,N,""MRP:" & Val(StrMrpRate) & """")
+
+                  objWriter.WriteLine("B539,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A457,90,2,2,1,1,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A533,157,2,2,1,1,N,""Maple Fabric Store""")
                   objWriter.WriteLine("A528,27,2,2,1,1,N,""" & StrProduct & """")
                   objWriter.WriteLine("A539,64,2,3,2,1,N,""MRP:" & Val(StrMrpRate) & """")
 
-                  objWriter.WriteLine("B539,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
-                  objWriter.WriteLine("A183,90,2,2,1,1,N,""" & StrBarcodeNo & """")
-                  objWriter.WriteLine("A259,157,2,2,1,1,N,""Maple Fabric Store""")
-                  objWriter.WriteLine("A254,27,2,2,1,1,N,""" & StrProduct & """")
-                  objWriter.WriteLine("A265,64,2,3,2,1,N,""MRP:" & Val(StrMrpRate) & """")
-
                   objWriter.WriteLine("P1")
                   objWriter.WriteLine("<xpml></page></xpml><xpml><end/></xpml>")
                ElseIf Val(StrTotNoOfPrint) - Val(IntTotRecCount) = 1 Then
+                  objWriter.WriteLine("N")
                   objWriter.WriteLine("B812,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A730,90,2,2,1,1,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A806,157,2,2,1,1,N,""Maple Fabric Store""")
@@ -386,16 +387,16 @@ Public Class ClsPrint
             Else
                If Val(StrTotNoOfPrint) = 2 Then
                   objWriter.WriteLine("B812,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
+                  objWriter.WriteLine("A730,90,2,2,1,1,N,""" & StrBarcodeNo & """")
+                  objWriter.WriteLine("A806,157,2,2,1,1,N,""Maple Fabric Store""")
+                  objWriter.WriteLine("A801,27,2,2,1,1,N,""" & StrProduct & """")
+                  objWriter.WriteLine("A812,64,2,3,2,1,N,""MRP:" & Val(StrMrpRate) & """")
+
+                  objWriter.WriteLine("B539,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A457,90,2,2,1,1,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A533,157,2,2,1,1,N,""Maple Fabric Store""")
                   objWriter.WriteLine("A528,27,2,2,1,1,N,""" & StrProduct & """")
                   objWriter.WriteLine("A539,64,2,3,2,1,N,""MRP:" & Val(StrMrpRate) & """")
-
-                  objWriter.WriteLine("B539,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
-                  objWriter.WriteLine("A183,90,2,2,1,1,N,""" & StrBarcodeNo & """")
-                  objWriter.WriteLine("A259,157,2,2,1,1,N,""Maple Fabric Store""")
-                  objWriter.WriteLine("A254,27,2,2,1,1,N,""" & StrProduct & """")
-                  objWriter.WriteLine("A265,64,2,3,2,1,N,""MRP:" & Val(StrMrpRate) & """")
 
                   objWriter.WriteLine("P1")
                   objWriter.WriteLine("<xpml></page></xpml><xpml><end/></xpml>")
@@ -411,7 +412,7 @@ Public Class ClsPrint
             End If
 
             objWriter.Close()
-            SendFileToPrinter(StrPrinterName, Directory.GetCurrentDirectory & "\BarCode.Prn")
+            If SendFileToPrinter(StrPrinterName, Directory.GetCurrentDirectory & "\BarCode.Prn") = False Then MsgBox("Printing Failed!", MsgBoxStyle.Information, "Messages")
          ElseIf ChkResult = False Then
             Exit Sub
          End If
@@ -498,7 +499,7 @@ Public Class ClsPrint
          End If
 
          objWriter.Close()
-         SendFileToPrinter(StrPrinterName, Directory.GetCurrentDirectory & "\BarCode.Prn")
+         If SendFileToPrinter(StrPrinterName, Directory.GetCurrentDirectory & "\BarCode.Prn") = False Then MsgBox("Printing Failed!", MsgBoxStyle.Information, "Messages")
       Catch ex As Exception
          MsgBox(ex.Message, MsgBoxStyle.Information, "Messages")
       End Try
@@ -584,9 +585,10 @@ Public Class ClsPrint
 
       pBytes = Marshal.StringToCoTaskMemAnsi(szString)
 
-      SendBytesToPrinter(szPrinterName, pBytes, Count)
+      Dim bSuccess As Boolean = SendBytesToPrinter(szPrinterName, pBytes, Count)
 
       Marshal.FreeCoTaskMem(pBytes)
 
+      Return bSuccess
    End Function
 End Class
