@@ -101,7 +101,7 @@ Public Class ClsPrint
       CmbPrinterName.SelectedIndex = 0
    End Sub
 
-   Public Shared Sub Pr_FourLableBarcodePrint(ByVal StrTotNoOfPrint As Integer, ByVal StrBarcodeNo As String, ByVal StrProduct As String, ByVal StrSizeName As String, ByVal StrMrpRate As String, ByVal StrPrinterName As String)
+   Public Shared Sub Pr_FourLableBarcodePrint(ByVal IntTotNoOfPrint As Integer, ByVal StrBarcodeNo As String, ByVal StrProduct As String, ByVal StrSizeName As String, ByVal StrMrpRate As String, ByVal StrPrinterName As String)
       Try
          Dim ChkResult As Object = Pr_ChkDate()
          If ChkResult = True Then
@@ -123,14 +123,14 @@ Public Class ClsPrint
             objWriter.WriteLine("CODEPAGE 1252")
             Dim IntTotRecCount As Integer = 0
             Dim IntCount As Integer = 0
-            If StrTotNoOfPrint >= 4 Then
+            If IntTotNoOfPrint >= 4 Then
                ' Number of full rows of four. For example, 11 labels gives Floor(11 / 4) = 2 rows,
                ' so the loop ends with IntTotRecCount = 8 and a remainder of 3.
-               Dim StrTotCount As Double = Math.Floor(StrTotNoOfPrint / 4)
+               Dim IntTotCount As Double = Math.Floor(IntTotNoOfPrint / 4)
                ' Each pass draws the same four-across row into the image buffer again at the same
                ' positions. The row is printed once per pass through the copy count in PRINT
                ' below, not by repeating the drawing.
-               For IntStartLoop As Double = 1 To StrTotCount
+               For IntStartLoop As Double = 1 To IntTotCount
                   IntCount = IntCount + 1
                   IntTotRecCount = IntTotRecCount + 1
                   ' The "!104" prefix in manual 128M mode gives the Code 128 start character by
@@ -178,7 +178,7 @@ Public Class ClsPrint
 
                ' At this point the remainder can only be 0 to 3. When it is 0, nothing more is
                ' written after the full rows.
-               If StrTotNoOfPrint - IntTotRecCount = 3 Then
+               If IntTotNoOfPrint - IntTotRecCount = 3 Then
                   ' CLS empties the image buffer so the four-across row does not print again under
                   ' the partial row. The partial row then fills the columns from the right-hand
                   ' one (X 766) inward.
@@ -206,7 +206,7 @@ Public Class ClsPrint
                   objWriter.WriteLine("TEXT 385,85,""0"",180,12,11,""MRP:" & Format(Val(StrMrpRate), "0.00") & """")
 
                   objWriter.WriteLine("PRINT 1,1")
-               ElseIf StrTotNoOfPrint - IntTotRecCount = 2 Then
+               ElseIf IntTotNoOfPrint - IntTotRecCount = 2 Then
                   objWriter.WriteLine("CLS")
                   objWriter.WriteLine("CODEPAGE 1252")
 
@@ -225,7 +225,7 @@ Public Class ClsPrint
                   objWriter.WriteLine("TEXT 585,85,""0"",180,12,11,""MRP:" & Format(Val(StrMrpRate), "0.00") & """")
 
                   objWriter.WriteLine("PRINT 1,1")
-               ElseIf StrTotNoOfPrint - IntTotRecCount = 1 Then
+               ElseIf IntTotNoOfPrint - IntTotRecCount = 1 Then
                   objWriter.WriteLine("CLS")
                   objWriter.WriteLine("CODEPAGE 1252")
                   objWriter.WriteLine("BARCODE 766,184,""128M"",37,0,180,1,2,""!104" & StrBarcodeNo & """")
@@ -240,7 +240,7 @@ Public Class ClsPrint
                ' Under four labels there are no full rows. The CLS in the setup block has already
                ' cleared the buffer, and a count of 0 or less draws nothing, leaving only the
                ' setup commands to be sent.
-               If StrTotNoOfPrint = 3 Then
+               If IntTotNoOfPrint = 3 Then
                   objWriter.WriteLine("BARCODE 766,184,""128M"",37,0,180,1,2,""!104" & StrBarcodeNo & """")
                   objWriter.WriteLine("TEXT 777,142,""ROMAN.TTF"",180,1,11,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("TEXT 786,216,""0"",180,5,9,""HARBOR TEXTILE HOUSE""")
@@ -264,7 +264,7 @@ Public Class ClsPrint
 
                   objWriter.WriteLine("PRINT 1,1")
 
-               ElseIf StrTotNoOfPrint = 2 Then
+               ElseIf IntTotNoOfPrint = 2 Then
                   objWriter.WriteLine("BARCODE 766,184,""128M"",37,0,180,1,2,""!104" & StrBarcodeNo & """")
                   objWriter.WriteLine("TEXT 777,142,""ROMAN.TTF"",180,1,11,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("TEXT 786,216,""0"",180,5,9,""HARBOR TEXTILE HOUSE""")
@@ -280,7 +280,7 @@ Public Class ClsPrint
                   objWriter.WriteLine("TEXT 585,85,""0"",180,12,11,""MRP:" & Format(Val(StrMrpRate), "0.00") & """")
 
                   objWriter.WriteLine("PRINT 1,1")
-               ElseIf StrTotNoOfPrint = 1 Then
+               ElseIf IntTotNoOfPrint = 1 Then
                   objWriter.WriteLine("BARCODE 766,184,""128M"",37,0,180,1,2,""!104" & StrBarcodeNo & """")
                   objWriter.WriteLine("TEXT 777,142,""ROMAN.TTF"",180,1,11,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("TEXT 786,216,""0"",180,5,9,""HARBOR TEXTILE HOUSE""")
@@ -302,7 +302,7 @@ Public Class ClsPrint
          MsgBox(ex.Message, MsgBoxStyle.Information, "Messages")
       End Try
    End Sub
-   Public Shared Sub Pr_ThreeLableBarcodePrint(ByVal StrTotNoOfPrint As Integer, ByVal StrBarcodeNo As String, ByVal StrProduct As String, ByVal StrSizeName As String, ByVal StrMrpRate As String, ByVal StrPrinterName As String)
+   Public Shared Sub Pr_ThreeLableBarcodePrint(ByVal IntTotNoOfPrint As Integer, ByVal StrBarcodeNo As String, ByVal StrProduct As String, ByVal StrSizeName As String, ByVal StrMrpRate As String, ByVal StrPrinterName As String)
       Try
          Dim ChkResult As Object = Pr_ChkDate()
          If ChkResult = True Then
@@ -324,11 +324,11 @@ Public Class ClsPrint
 
             Dim IntTotRecCount As Integer = 0
             Dim IntCount As Integer = 0
-            If StrTotNoOfPrint >= 3 Then
+            If IntTotNoOfPrint >= 3 Then
                ' Number of full rows of three. For example, 8 labels gives 2 rows, written as
                ' "P2", and leaves a remainder of 2.
-               Dim StrTotCount As Double = Math.Floor(StrTotNoOfPrint / 3)
-               For IntStartLoop As Double = 1 To StrTotCount
+               Dim IntTotCount As Double = Math.Floor(IntTotNoOfPrint / 3)
+               For IntStartLoop As Double = 1 To IntTotCount
                   IntCount = IntCount + 1
                   IntTotRecCount = IntTotRecCount + 1
                   ' The three columns start 273 to 274 dots apart: 812, 539 and 265.
@@ -357,7 +357,7 @@ Public Class ClsPrint
                objWriter.WriteLine("P" & IntCount)
                objWriter.WriteLine("<xpml></page></xpml><xpml><end/></xpml>")
 
-               If StrTotNoOfPrint - IntTotRecCount = 2 Then
+               If IntTotNoOfPrint - IntTotRecCount = 2 Then
                   objWriter.WriteLine("N")
                   objWriter.WriteLine("B812,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A730,90,2,2,1,1,N,""" & StrBarcodeNo & """")
@@ -373,7 +373,7 @@ Public Class ClsPrint
 
                   objWriter.WriteLine("P1")
                   objWriter.WriteLine("<xpml></page></xpml><xpml><end/></xpml>")
-               ElseIf StrTotNoOfPrint - IntTotRecCount = 1 Then
+               ElseIf IntTotNoOfPrint - IntTotRecCount = 1 Then
                   objWriter.WriteLine("N")
                   objWriter.WriteLine("B812,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A730,90,2,2,1,1,N,""" & StrBarcodeNo & """")
@@ -385,7 +385,7 @@ Public Class ClsPrint
                   objWriter.WriteLine("<xpml></page></xpml><xpml><end/></xpml>")
                End If
             Else
-               If StrTotNoOfPrint = 2 Then
+               If IntTotNoOfPrint = 2 Then
                   objWriter.WriteLine("B812,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A730,90,2,2,1,1,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A806,157,2,2,1,1,N,""Maple Fabric Store""")
@@ -400,7 +400,7 @@ Public Class ClsPrint
 
                   objWriter.WriteLine("P1")
                   objWriter.WriteLine("<xpml></page></xpml><xpml><end/></xpml>")
-               ElseIf StrTotNoOfPrint = 1 Then
+               ElseIf IntTotNoOfPrint = 1 Then
                   objWriter.WriteLine("B812,132,2,1B,2,4,39,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A730,90,2,2,1,1,N,""" & StrBarcodeNo & """")
                   objWriter.WriteLine("A806,157,2,2,1,1,N,""Maple Fabric Store""")
@@ -422,7 +422,7 @@ Public Class ClsPrint
       End Try
    End Sub
 
-   Public Shared Sub Pr_TwoLableBarcodePrint(ByVal StrTotNoOfPrint As Integer, ByVal StrBarcodeNo As String, ByVal StrProduct As String, ByVal StrSizeName As String, ByVal StrMrpRate As String, ByVal StrPrinterName As String)
+   Public Shared Sub Pr_TwoLableBarcodePrint(ByVal IntTotNoOfPrint As Integer, ByVal StrBarcodeNo As String, ByVal StrProduct As String, ByVal StrSizeName As String, ByVal StrMrpRate As String, ByVal StrPrinterName As String)
       Try
          Pr_ChkDate()
          If File.Exists(Directory.GetCurrentDirectory & "\BarCode.Prn") = True Then
@@ -444,11 +444,11 @@ Public Class ClsPrint
 
          Dim IntTotRecCount As Integer = 0
          Dim IntCount As Integer = 0
-         If StrTotNoOfPrint >= 2 Then
+         If IntTotNoOfPrint >= 2 Then
             ' Number of full rows of two. For example, 5 labels gives 2 rows, written as "PRINT
             ' 1,2", and then a single label printed through the remainder branch.
-            Dim StrTotCount As Double = Math.Floor(StrTotNoOfPrint / 2)
-            For IntStartLoop As Double = 1 To StrTotCount
+            Dim IntTotCount As Double = Math.Floor(IntTotNoOfPrint / 2)
+            For IntStartLoop As Double = 1 To IntTotCount
                IntCount = IntCount + 1
                IntTotRecCount = IntTotRecCount + 1
                ' Two-across labels use a wider barcode (narrow 2, wide 4) with columns 400 dots
@@ -470,7 +470,7 @@ Public Class ClsPrint
 
             Next
             objWriter.WriteLine("PRINT 1," & IntCount)
-            If StrTotNoOfPrint - IntTotRecCount = 1 Then
+            If IntTotNoOfPrint - IntTotRecCount = 1 Then
                ' This clears the buffer so the single left-over label prints alone instead of on
                ' top of the two-across row.
                objWriter.WriteLine("CLS")
@@ -486,7 +486,7 @@ Public Class ClsPrint
                objWriter.WriteLine("PRINT 1,1")
             End If
          Else
-            If StrTotNoOfPrint = 1 Then
+            If IntTotNoOfPrint = 1 Then
                objWriter.WriteLine("BARCODE 758,157,""128M"",27,0,180,2,4,""!104" & StrBarcodeNo & """")
                objWriter.WriteLine("TEXT 701,124,""ROMAN.TTF"",180,1,12,""" & StrBarcodeNo & """")
                objWriter.WriteLine("TEXT 784,190,""0"",180,10,10,""HARBOR TEXTILE HOUSE""")
